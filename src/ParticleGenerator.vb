@@ -833,7 +833,7 @@ EndGeneration:
         If outPutManualGen = False Then s = s + vbCrLf + "// PG_outputKWT='0'" Else s = s + vbCrLf + "// PG_outputKWT='1'"
         If outPutKeyword = False Then s = s + vbCrLf + "// PG_outputMG='0'" Else s = s + vbCrLf + "// PG_outputMG='1'"
         If boundaryType = 1 Then s = s + vbCrLf + "// PG_volGeometry='box'" Else If boundaryType = 0 Then s = s + vbCrLf + "// PG_volGeometry='cylinder'"
-        s = s + vbCrLf + "// PG_volDimensions='" & Main.P(limit1 + (L / 2 + R)) & ";" & Main.P(limit2 + (L / 2 + R)) & "'"
+        s = s + vbCrLf + "// PG_volDimensions='" & Main.P((limit1 + (L / 2 + R)) * 2) & ";" & Main.P((limit2 + (L / 2 + R)) * 2) & "'"
         s = s + vbCrLf + "// PG_volHeight='" & Main.P(limitHeight) & "'"
         s = s + vbCrLf + "// PG_volPosition='" & Main.P(vMainPositionCorrection.X) & ";" & Main.P(vMainPositionCorrection.Y) & ";" & Main.P(vMainPositionCorrection.Z) & "'"
         s = s + vbCrLf + "// PG_volRotation='" & Main.TextBox_vMainRotX.Text & ";" & Main.TextBox_vMainRotY.Text & ";" & Main.TextBox_vMainRotZ.Text & "'"
@@ -860,9 +860,8 @@ EndGeneration:
         s = s + vbCrLf + "// Generation date:                     " & Date.Now.ToString
         s = s + vbCrLf
         s = s + vbCrLf + "// Total amount of generated flexibles: " & CStr(UBound(ptcs) + 1)
-        ' The header shows each recorded maximum minus one.
-        s = s + vbCrLf + "// Max. unplaceable flexibles in a row: " & CStr(infomaxCollisionCountParticle - 1)
-        s = s + vbCrLf + "// Max. tries for spatial orientation:  " & CStr(infoMaxCollisionCountAngle - 1)
+        s = s + vbCrLf + "// Max. unplaceable flexibles in a row: " & CStr(infomaxCollisionCountParticle)
+        s = s + vbCrLf + "// Max. tries for spatial orientation:  " & CStr(infoMaxCollisionCountAngle)
         s = s + vbCrLf
         s = s + vbCrLf + "//////////////////////////////// ParticleGenerator GENERATION DATA /////////////////////////////////"
         s = s + vbCrLf
@@ -956,15 +955,15 @@ EndGeneration:
             ts.WriteLine("*addParticles, name='ptc_cluster', type(2)")
             ts.WriteLine("*setParticles, name='ptc_cluster', material='MATERIAL', collisionOffset(0), transDelete(0), rotDelete(0), color(255;242.25;63.75)")
             ts.WriteLine("*cluster, name='ptc_cluster', centreOfMass(0;0;0)")
-            ' Cluster spheres run along local Z from -L/2 to L/2. Math.Max keeps a sphere count of
-            ' 0 from dividing by zero.
+            ' Cluster spheres run along local X, which each flexible's quaternion turns onto its rod,
+            ' from -L/2 to L/2. Math.Max keeps a sphere count of 0 from dividing by zero.
             For j = 0 To nrSpheresInParticle
-                ts.WriteLine("*cluster, name='ptc_cluster', addSphere(0;0;" & c2p((-L / 2) + (L / Math.Max(nrSpheresInParticle, 1) * j)) & ")")
+                ts.WriteLine("*cluster, name='ptc_cluster', addSphere(" & c2p((-L / 2) + (L / Math.Max(nrSpheresInParticle, 1) * j)) & ";0;0)")
             Next
             ts.WriteLine("*addGeneration, name='manualgeneration', particle='ptc_cluster', type(2)")
             ts.WriteLine("*setGeneration, name='manualgeneration', addingTime(" & c2p(tFirstInsertTime) & "), transVelocity(" & c2p(vel.X) & ";" & c2p(vel.Y) & ";" & c2p(vel.Z) & ")")
             For i = 0 To UBound(ptcs)
-                ts.WriteLine("'*setGeneration, name='manualgeneration', addManual(" & c2p(ptcs(i).pm.X) & ";" & c2p(ptcs(i).pm.Y) & ";" & c2p(ptcs(i).pm.Z) & "), quaternion(" & c2p(ptcs(i).q.X) & ";" & c2p(ptcs(i).q.Y) & ";" & c2p(ptcs(i).q.Z) & ";" & c2p(ptcs(i).q.W) & ")")
+                ts.WriteLine("*setGeneration, name='manualgeneration', addManual(" & c2p(ptcs(i).pm.X) & ";" & c2p(ptcs(i).pm.Y) & ";" & c2p(ptcs(i).pm.Z) & "), quaternion(" & c2p(ptcs(i).q.X) & ";" & c2p(ptcs(i).q.Y) & ";" & c2p(ptcs(i).q.Z) & ";" & c2p(ptcs(i).q.W) & ")")
             Next
             ts.WriteLine("")
             ts.WriteLine("////////////////////////////////////// ParticleGenerator END ///////////////////////////////////////")

@@ -1,4 +1,6 @@
 Public Class Main
+    Private Const SettingsKey As String = "HKEY_CURRENT_USER\Software\Branedex\ParticleGenerator"
+
     ''' <summary>
     ''' Written into the header of each generated file.
     ''' </summary>
@@ -11,6 +13,55 @@ Public Class Main
     Public Function P(ByVal d As Decimal) As String
         P = Replace(d.ToString(), ",", ".")
     End Function
+
+    ''' <summary>
+    ''' Puts back what the last run saved in the registry (see ptcwrite). outputKWT holds the
+    ''' manual-generation choice and outputMG the keyword choice. Nothing saved leaves the designer's
+    ''' values.
+    ''' </summary>
+    Private Sub Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim manualGen As String = Saved("outputKWT")
+        Dim keyword As String = Saved("outputMG")
+        If manualGen IsNot Nothing Then CheckBox_outPutManualGen.Checked = (manualGen = "1")
+        If keyword IsNot Nothing Then CheckBox_outPutKeyword.Checked = (keyword = "1")
+        Select Case Saved("volGeometry")
+            Case "box" : RadioButton_box.Checked = True
+            Case "cylinder" : RadioButton_cylinder.Checked = True
+        End Select
+        Restore("volDimensions", TextBox_limit1, TextBox_limit2)
+        Restore("volHeight", TextBox_limitHeight)
+        Restore("volPosition", TextBox_vMainPosX, TextBox_vMainPosY, TextBox_vMainPosZ)
+        Restore("volRotation", TextBox_vMainRotX, TextBox_vMainRotY, TextBox_vMainRotZ)
+        Restore("velocity", TextBox_normalVelocity)
+        Restore("insertInterval", TextBox_tInsertInterval)
+        Restore("startPtcID", TextBox_startID)
+        Restore("insertFirstTime", TextBox_tFirstInsertTime)
+        Restore("flxRadius", TextBox_R)
+        Restore("flxLength", TextBox_L)
+        Restore("flxPtcs", TextBox_nrSpheresInParticle)
+        Restore("flxCritTotalPtcs", TextBox_maxAmountParticles)
+        Restore("flxCritUnplPtcs", TextBox_maxCollisionCountParticle)
+        Restore("flxSpatialOrientLevel", TextBox_icoLevel)
+        Restore("flxManPtcAlignemt", TextBox_vCorRotX, TextBox_vCorRotY, TextBox_vCorRotZ)
+        Restore("flxStartBondingID", TextBox_startBondingID)
+        Restore("additionalSettings", Nothing, TextBox_maxCollisionCountAngle, TextBox_SmallQuatAngles)
+    End Sub
+
+    Private Function Saved(ByVal name As String) As String
+        Saved = My.Computer.Registry.GetValue(SettingsKey, name, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Splits a saved "a;b;c" value over the boxes in order; a box given as Nothing skips its part.
+    ''' </summary>
+    Private Sub Restore(ByVal name As String, ByVal ParamArray boxes() As TextBox)
+        Dim value As String = Saved(name)
+        If value Is Nothing Then Exit Sub
+        Dim parts() As String = value.Split(";"c)
+        For i = 0 To Math.Min(UBound(boxes), UBound(parts))
+            If boxes(i) IsNot Nothing Then boxes(i).Text = parts(i)
+        Next
+    End Sub
 
     ''' <summary>
     ''' One ParticleGenerator serves one run, since Fill halves limit1 and limit2 in place. Numbers

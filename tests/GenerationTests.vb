@@ -218,4 +218,35 @@ Public Class GenerationTests
         Assert.Contains("// Max. tries for spatial orientation:  21" & vbCrLf, text)
         Assert.Contains("// PG_volDimensions='3;2'", text)
     End Sub
+
+    <Fact>
+    Public Sub NextStartShowsTheLastRunsSettings()
+        Dim typed As New Dictionary(Of String, String) From {
+            {"TextBox_limit1", "12.5"}, {"TextBox_limit2", "9"}, {"TextBox_limitHeight", "7"},
+            {"TextBox_vMainPosX", "1"}, {"TextBox_vMainPosY", "-2"}, {"TextBox_vMainPosZ", "3.5"},
+            {"TextBox_vMainRotX", "10"}, {"TextBox_vMainRotY", "20"}, {"TextBox_vMainRotZ", "30"},
+            {"TextBox_normalVelocity", "3"}, {"TextBox_tInsertInterval", "0.25"}, {"TextBox_tFirstInsertTime", "0.5"},
+            {"TextBox_startID", "7"}, {"TextBox_R", "0.2"}, {"TextBox_L", "1.5"}, {"TextBox_nrSpheresInParticle", "3"},
+            {"TextBox_maxAmountParticles", "5"}, {"TextBox_maxCollisionCountParticle", "4"}, {"TextBox_icoLevel", "1"},
+            {"TextBox_vCorRotX", "5"}, {"TextBox_vCorRotY", "6"}, {"TextBox_vCorRotZ", "7"},
+            {"TextBox_startBondingID", "11"}, {"TextBox_maxCollisionCountAngle", "9"}, {"TextBox_SmallQuatAngles", "2"}}
+        Generate(Sub(f)
+                     f.RadioButton_box.Checked = True
+                     f.CheckBox_outPutKeyword.Checked = False
+                     f.CheckBox_outPutManualGen.Checked = True
+                     For Each setting In typed
+                         f.Controls.Find(setting.Key, True)(0).Text = setting.Value
+                     Next
+                 End Sub)
+
+        Global.ParticleGenerator.My.Forms.Main = Nothing
+        Dim restarted As Main = Global.ParticleGenerator.My.Forms.Main
+        restarted.Show()
+        Assert.True(restarted.RadioButton_box.Checked)
+        Assert.False(restarted.CheckBox_outPutKeyword.Checked)
+        Assert.True(restarted.CheckBox_outPutManualGen.Checked)
+        For Each setting In typed
+            Assert.Equal(setting.Key & "=" & setting.Value, setting.Key & "=" & restarted.Controls.Find(setting.Key, True)(0).Text)
+        Next
+    End Sub
 End Class

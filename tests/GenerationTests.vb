@@ -170,7 +170,7 @@ Public Class GenerationTests
         ' Turned 90° about X, the fall along -Z becomes +Y and the cylinder's axis runs along -Y
         ' from the position.
         For Each m As Match In Regex.Matches(text, "transVelocity\(([^)]*)\)")
-            Assert.Equal(New Vector3(0, 2, 0), Vec(m.Groups(1).Value), New VectorComparer)
+            Assert.True(Vector3.Distance(New Vector3(0, 2, 0), Vec(m.Groups(1).Value)) < Tolerance, m.Value)
         Next
         For Each s In Spheres(IO.Path.Combine(folder, "run.inp"))
             Dim p = s.Position - New Vector3(1, 2, 3)
@@ -178,18 +178,6 @@ Public Class GenerationTests
             Assert.InRange(-p.Y, R - Tolerance, 10 - R + Tolerance)
         Next
     End Sub
-
-    Private Class VectorComparer
-        Implements IEqualityComparer(Of Vector3)
-
-        Public Overloads Function Equals(ByVal a As Vector3, ByVal b As Vector3) As Boolean Implements IEqualityComparer(Of Vector3).Equals
-            Return Vector3.Distance(a, b) < Tolerance
-        End Function
-
-        Public Overloads Function GetHashCode(ByVal v As Vector3) As Integer Implements IEqualityComparer(Of Vector3).GetHashCode
-            Return 0
-        End Function
-    End Class
 
     <Fact>
     Public Sub FlexiblesNeverTouchAndTheRunStopsWhenNoneFits()

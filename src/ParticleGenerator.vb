@@ -473,6 +473,7 @@ Public Class ParticleGenerator
         ' neighbour. Example: L 2, R 0.5 gives minDistance 2 and maxDistance sqrt(4 + 4) ≈ 2.83.
         Dim minDistance As Decimal = L / 2 + 2 * R
         Dim maxDistance As Decimal = Math.Sqrt(L * L + minDistance * minDistance)
+        If UBound(ptcs) + 1 >= maxAmountParticles Then GoTo EndGeneration
 
 NewParticleChoice:
         ptc.pm = randomXYZinBoundary()
@@ -509,7 +510,7 @@ NewParticleChoice:
             iStart = CInt(RndInt(0, UBound(p)))
             Dim iEnde As Integer
             ' The search walks cyclically through p from iStart. iEnde is the index just before
-            ' iStart, and the loop stops on reaching it.
+            ' iStart, and the loop stops once it has been tried.
             If iStart <> 0 Then
                 iEnde = iStart - 1
             Else
@@ -575,12 +576,13 @@ Collision:
                     End If
                     GoTo EndGeneration
                 End If
+                If iStart = iEnde Then Exit Do
                 If iStart <> UBound(p) Then
                     iStart += 1
                 Else
                     iStart = 0
                 End If
-            Loop While iStart <> iEnde
+            Loop
 
             ' Every direction collided before the angle limit was reached, so this position also
             ' counts as unplaceable.
@@ -937,9 +939,9 @@ EndGeneration:
 
                     ts = ofile.OpenTextFile(sPath & "/" & sFilename & "_kwt.inp", 2, True)
                     ts.WriteLine(s)
-                    ' One timing entry per batch number from 0 to the highest. Time and path use
-                    ' the same expression as the batch file names.
-                    For i = 0 To ptcs(UBound(ptcs)).fileNr
+                    ' One timing entry per batch number from the lowest to the highest. Time and path
+                    ' use the same expression as the batch file names.
+                    For i = ptcs(0).fileNr To ptcs(UBound(ptcs)).fileNr
                         ts.WriteLine("*addKeywordTiming, time(" & c2p(tInsertInterval * i + tFirstInsertTime) & "), path='$workingdir/" & sFilename & "_t" & c2p(tInsertInterval * i + tFirstInsertTime) & ".inp'")
                     Next
                     ts.WriteLine("")

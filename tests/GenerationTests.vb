@@ -83,6 +83,10 @@ Public Class GenerationTests
         Dim bondings = Regex.Matches(text, "^\*addBonding, IDA\((\d+)\), IDB\((\d+)\)", RegexOptions.Multiline).Cast(Of Match).
             Select(Function(m) (CInt(m.Groups(1).Value), CInt(m.Groups(2).Value)))
         Assert.Equal(found.Where(Function(s, i) i Mod 5 < 4).Select(Function(s) (s.ID, s.ID + 1)), bondings)
+
+        ' One flexible asked for is one written.
+        folder = Generate(Sub(f) f.TextBox_maxAmountParticles.Text = "1")
+        Assert.Equal(5, Spheres(IO.Path.Combine(folder, "run.inp")).Count)
     End Sub
 
     <Fact>
@@ -128,6 +132,17 @@ Public Class GenerationTests
             total += batch.Count
         Next
         Assert.Equal(60 * 5, total)
+
+        ' With a band of 0.001 the lowest flexible nearly always lies above the first, so batch 0
+        ' is empty; the timings name only batch files that were written.
+        folder = Generate(Sub(f)
+                              f.TextBox_tInsertInterval.Text = "0.001"
+                              f.TextBox_normalVelocity.Text = "1"
+                              f.TextBox_maxAmountParticles.Text = "5"
+                          End Sub)
+        For Each timing As Match In Regex.Matches(IO.File.ReadAllText(IO.Path.Combine(folder, "run_kwt.inp")), "path='\$workingdir/([^']*)'")
+            Assert.True(IO.File.Exists(IO.Path.Combine(folder, timing.Groups(1).Value)), timing.Value)
+        Next
     End Sub
 
     <Fact>
@@ -205,6 +220,14 @@ Public Class GenerationTests
         Assert.Contains("// Max. unplaceable flexibles in a row: 6" & vbCrLf, text)
         Assert.Contains("// Max. tries for spatial orientation:  21" & vbCrLf, text)
         Assert.Contains("// PG_volDimensions='3;2'", text)
+
+        ' With more tries allowed than the 6 directions of level 0, a flexible is given up only
+        ' after every direction, the one just before its random start included, has collided.
+        text = IO.File.ReadAllText(IO.Path.Combine(Generate(Sub(f)
+                                                                 f.TextBox_icoLevel.Text = "0"
+                                                                 f.TextBox_maxCollisionCountAngle.Text = "100"
+                                                             End Sub), "run.inp"))
+        Assert.Contains("// Max. tries for spatial orientation:  6" & vbCrLf, text)
     End Sub
 
     <Fact>

@@ -31,7 +31,7 @@ Public Class ParticleGenerator
         Dim midpointid As Integer
     End Structure
 
-    Private Structure Vertex
+    Private Structure Triangle
         Dim k1id As Integer
         Dim k2id As Integer
         Dim k3id As Integer
@@ -43,10 +43,10 @@ Public Class ParticleGenerator
     ''' </summary>
     Private p() As Numerics.Vector3
     Private k() As Kante
-    Private v() As Vertex
+    Private v() As Triangle
 
     Private kanteTemp() As Kante
-    Private vertexTemp() As Vertex
+    Private triangleTemp() As Triangle
     Private infoMaxCollisionCountAngle As Integer
     Private infomaxCollisionCountParticle As Integer
     Private ptcs() As particle
@@ -197,7 +197,7 @@ Public Class ParticleGenerator
         Next
 
         For i = 0 To level - 1
-            splitVerticesInFour()
+            splitTrianglesInFour()
         Next
     End Sub
 
@@ -205,7 +205,7 @@ Public Class ParticleGenerator
     ''' Splits every triangle into four. After n levels there are 20·4^n triangles, 30·4^n edges and
     ''' 10·4^n + 2 points; level 1 gives 80, 120 and 42.
     ''' </summary>
-    Private Sub splitVerticesInFour()
+    Private Sub splitTrianglesInFour()
         Dim i As Integer
         Dim p2id As Integer
         Dim p3id As Integer
@@ -223,19 +223,19 @@ Public Class ParticleGenerator
         Next
 
         ReDim kanteTemp(0)
-        ReDim vertexTemp(0)
+        ReDim triangleTemp(0)
 
         ' First pass builds the middle triangle of each face from its three edge midpoints. Each
         ' such triangle takes three new edges that so far know only this triangle; the corner
         ' triangle on the other side adds itself later.
         For i = 0 To UBound(v)
-            ' kanteTemp and vertexTemp each start with one slot. The first face reuses those
+            ' kanteTemp and triangleTemp each start with one slot. The first face reuses those
             ' slots, and later faces append.
             If UBound(kanteTemp) = 0 Then
                 ReDim kanteTemp(3 - 1)
             Else
                 ReDim Preserve kanteTemp(UBound(kanteTemp) + 3)
-                ReDim Preserve vertexTemp(UBound(vertexTemp) + 1)
+                ReDim Preserve triangleTemp(UBound(triangleTemp) + 1)
             End If
             kanteTemp(UBound(kanteTemp) - 2).p1id = k(v(i).k1id).midpointid
             kanteTemp(UBound(kanteTemp) - 2).p2id = k(v(i).k2id).midpointid
@@ -248,13 +248,13 @@ Public Class ParticleGenerator
             sortKantenPoint(UBound(kanteTemp) - 1)
             sortKantenPoint(UBound(kanteTemp) - 0)
 
-            vertexTemp(UBound(vertexTemp)).k1id = UBound(kanteTemp) - 2
-            vertexTemp(UBound(vertexTemp)).k2id = UBound(kanteTemp) - 1
-            vertexTemp(UBound(vertexTemp)).k3id = UBound(kanteTemp) - 0
+            triangleTemp(UBound(triangleTemp)).k1id = UBound(kanteTemp) - 2
+            triangleTemp(UBound(triangleTemp)).k2id = UBound(kanteTemp) - 1
+            triangleTemp(UBound(triangleTemp)).k3id = UBound(kanteTemp) - 0
 
-            kanteTemp(UBound(kanteTemp) - 2).v1id = UBound(vertexTemp)
-            kanteTemp(UBound(kanteTemp) - 1).v1id = UBound(vertexTemp)
-            kanteTemp(UBound(kanteTemp) - 0).v1id = UBound(vertexTemp)
+            kanteTemp(UBound(kanteTemp) - 2).v1id = UBound(triangleTemp)
+            kanteTemp(UBound(kanteTemp) - 1).v1id = UBound(triangleTemp)
+            kanteTemp(UBound(kanteTemp) - 0).v1id = UBound(triangleTemp)
             kanteTemp(UBound(kanteTemp) - 2).v2id = -1
             kanteTemp(UBound(kanteTemp) - 1).v2id = -1
             kanteTemp(UBound(kanteTemp) - 0).v2id = -1
@@ -270,25 +270,25 @@ Public Class ParticleGenerator
             If p4id = p2id Or p4id = p3id Then p4id = k(v(i).k3id).p1id
             If p4id = p2id Or p4id = p3id Then p4id = k(v(i).k3id).p2id
 
-            ReDim Preserve vertexTemp(UBound(vertexTemp) + 3)
+            ReDim Preserve triangleTemp(UBound(triangleTemp) + 3)
 
             ' The second edge holding p2id decides which midpoints belong to the corner at p2id
             ' and which to the corner at p3id.
             If p2id = k(v(i).k2id).p1id Or p2id = k(v(i).k2id).p2id Then
-                createVertex(UBound(vertexTemp) - 2, p2id, k(v(i).k1id).midpointid, k(v(i).k2id).midpointid)
-                createVertex(UBound(vertexTemp) - 1, p3id, k(v(i).k1id).midpointid, k(v(i).k3id).midpointid)
-                createVertex(UBound(vertexTemp) - 0, p4id, k(v(i).k2id).midpointid, k(v(i).k3id).midpointid)
+                createTriangle(UBound(triangleTemp) - 2, p2id, k(v(i).k1id).midpointid, k(v(i).k2id).midpointid)
+                createTriangle(UBound(triangleTemp) - 1, p3id, k(v(i).k1id).midpointid, k(v(i).k3id).midpointid)
+                createTriangle(UBound(triangleTemp) - 0, p4id, k(v(i).k2id).midpointid, k(v(i).k3id).midpointid)
             ElseIf p2id = k(v(i).k3id).p1id Or p2id = k(v(i).k3id).p2id Then
-                createVertex(UBound(vertexTemp) - 2, p2id, k(v(i).k1id).midpointid, k(v(i).k3id).midpointid)
-                createVertex(UBound(vertexTemp) - 1, p3id, k(v(i).k1id).midpointid, k(v(i).k2id).midpointid)
-                createVertex(UBound(vertexTemp) - 0, p4id, k(v(i).k2id).midpointid, k(v(i).k3id).midpointid)
+                createTriangle(UBound(triangleTemp) - 2, p2id, k(v(i).k1id).midpointid, k(v(i).k3id).midpointid)
+                createTriangle(UBound(triangleTemp) - 1, p3id, k(v(i).k1id).midpointid, k(v(i).k2id).midpointid)
+                createTriangle(UBound(triangleTemp) - 0, p4id, k(v(i).k2id).midpointid, k(v(i).k3id).midpointid)
             End If
         Next
 
-        ReDim v(UBound(vertexTemp))
+        ReDim v(UBound(triangleTemp))
 
-        For i = 0 To UBound(vertexTemp)
-            v(i) = vertexTemp(i)
+        For i = 0 To UBound(triangleTemp)
+            v(i) = triangleTemp(i)
         Next
 
         ReDim k(UBound(kanteTemp))
@@ -302,7 +302,7 @@ Public Class ParticleGenerator
     ''' Builds triangle vid from three point indices. It reuses an edge that a neighbouring triangle
     ''' already created, so each edge ends with both its triangles in v1id and v2id.
     ''' </summary>
-    Private Sub createVertex(ByVal vid As Integer, ByVal p1id As Integer, ByVal p2id As Integer, ByVal p3id As Integer)
+    Private Sub createTriangle(ByVal vid As Integer, ByVal p1id As Integer, ByVal p2id As Integer, ByVal p3id As Integer)
         Dim kid As Integer
 
         kid = kanteExistsWithID(p1id, p2id)
@@ -316,7 +316,7 @@ Public Class ParticleGenerator
             kanteTemp(kid).v1id = -1
             kanteTemp(kid).v2id = -1
         End If
-        vertexTemp(vid).k1id = kid
+        triangleTemp(vid).k1id = kid
 
         If kanteTemp(kid).v1id = -1 Then
             kanteTemp(kid).v1id = vid
@@ -335,7 +335,7 @@ Public Class ParticleGenerator
             kanteTemp(kid).v1id = -1
             kanteTemp(kid).v2id = -1
         End If
-        vertexTemp(vid).k2id = kid
+        triangleTemp(vid).k2id = kid
 
         If kanteTemp(kid).v1id = -1 Then
             kanteTemp(kid).v1id = vid
@@ -354,7 +354,7 @@ Public Class ParticleGenerator
             kanteTemp(kid).v1id = -1
             kanteTemp(kid).v2id = -1
         End If
-        vertexTemp(vid).k3id = kid
+        triangleTemp(vid).k3id = kid
 
         If kanteTemp(kid).v1id = -1 Then
             kanteTemp(kid).v1id = vid

@@ -38,7 +38,7 @@ Public Class ParticleGenerator
     End Structure
 
     ''' <summary>
-    ''' Unit directions. After ShuffeAndPositivierePointArray this holds one point per opposite
+    ''' Unit directions. After ShuffleAndPositivierePointArray this holds one point per opposite
     ''' pair, in random order.
     ''' </summary>
     Private p() As Numerics.Vector3
@@ -48,7 +48,7 @@ Public Class ParticleGenerator
     Private kanteTemp() As Kante
     Private triangleTemp() As Triangle
     Private infoMaxCollisionCountAngle As Integer
-    Private infomaxCollisionCountParticle As Integer
+    Private infoMaxCollisionCountParticle As Integer
     Private ptcs() As particle
 
     Public boundaryType As Integer
@@ -81,7 +81,7 @@ Public Class ParticleGenerator
     ''' </summary>
     Sub StartGeneration()
         GenerateIcosahedron(icoLevel)
-        ShuffeAndPositivierePointArray()
+        ShuffleAndPositivierePointArray()
         Fill()
         ptcwrite(folderPath, fileName)
         MsgBox("Generation finished.")
@@ -414,7 +414,7 @@ Public Class ParticleGenerator
         c2p = s
     End Function
 
-    Sub ShuffeAndPositivierePointArray()
+    Sub ShuffleAndPositivierePointArray()
         Dim i As Integer
         Dim temp(0) As Numerics.Vector3
         Dim rndId As Integer
@@ -451,7 +451,7 @@ Public Class ParticleGenerator
         Dim ptc As particle
         Dim collisionCountParticle As Integer
         infoMaxCollisionCountAngle = 0
-        infomaxCollisionCountParticle = 0
+        infoMaxCollisionCountParticle = 0
         ' limit1 and limit2 arrive as full widths and are overwritten with the half-range a rod
         ' centre may take. They are shrunk by L/2 + R so a rod of any orientation stays inside.
         ' Example: width 10, L 2, R 0.5 gives 5 - 1.5 = 3.5. ptcwrite adds L/2 + R back when
@@ -570,7 +570,7 @@ Collision:
                 If collisionCountAngle > infoMaxCollisionCountAngle Then infoMaxCollisionCountAngle = collisionCountAngle
                 If collisionCountAngle > maxCollisionCountAngle Then
                     collisionCountParticle += 1
-                    If collisionCountParticle > infomaxCollisionCountParticle Then infomaxCollisionCountParticle = collisionCountParticle
+                    If collisionCountParticle > infoMaxCollisionCountParticle Then infoMaxCollisionCountParticle = collisionCountParticle
                     If collisionCountParticle <= maxCollisionCountParticle Then
                         GoTo NewParticleChoice
                     End If
@@ -587,7 +587,7 @@ Collision:
             ' Every direction collided before the angle limit was reached, so this position also
             ' counts as unplaceable.
             collisionCountParticle += 1
-            If collisionCountParticle > infomaxCollisionCountParticle Then infomaxCollisionCountParticle = collisionCountParticle
+            If collisionCountParticle > infoMaxCollisionCountParticle Then infoMaxCollisionCountParticle = collisionCountParticle
             If collisionCountParticle > maxCollisionCountParticle Then GoTo EndGeneration
         End If
         GoTo NewParticleChoice
@@ -862,7 +862,7 @@ EndGeneration:
         s = s + vbCrLf + "// Generation date:                     " & Date.Now.ToString
         s = s + vbCrLf
         s = s + vbCrLf + "// Total amount of generated flexibles: " & CStr(UBound(ptcs) + 1)
-        s = s + vbCrLf + "// Max. unplaceable flexibles in a row: " & CStr(infomaxCollisionCountParticle)
+        s = s + vbCrLf + "// Max. unplaceable flexibles in a row: " & CStr(infoMaxCollisionCountParticle)
         s = s + vbCrLf + "// Max. tries for spatial orientation:  " & CStr(infoMaxCollisionCountAngle)
         s = s + vbCrLf
         s = s + vbCrLf + "//////////////////////////////// ParticleGenerator GENERATION DATA /////////////////////////////////"

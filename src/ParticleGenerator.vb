@@ -708,7 +708,7 @@ EndGeneration:
             ' rotQ turns UnitX onto the rod direction. Exact +X and -X are handled directly; -X
             ' uses 180° about Y.
             If Equals(dirX, dirV) Then
-                rotQ = New Numerics.Quaternion(0, 0, 0, 1)
+                rotQ = Numerics.Quaternion.Identity
                 rotAxis = Numerics.Vector3.UnitY
             ElseIf Equals(Numerics.Vector3.Negate(dirX), dirV) Then
                 rotQ = New Numerics.Quaternion(0, 1, 0, 0)
@@ -759,7 +759,7 @@ EndGeneration:
             Randomize()
             ' Random roll of 0 to 2π about the rod axis. The optional corrections follow about the
             ' rod axis (X), rotAxis (Y) and their cross product (Z), in that order.
-            ptcQ = Numerics.Quaternion.Concatenate(ptcQ, Numerics.Quaternion.CreateFromAxisAngle(dirV, RndDouble(0, 6.28318530717959D)))
+            ptcQ = Numerics.Quaternion.Concatenate(ptcQ, Numerics.Quaternion.CreateFromAxisAngle(dirV, RndDouble(0, 2 * Math.PI)))
             If vRotationCorrection.X <> 0 Then ptcQ = Numerics.Quaternion.Concatenate(ptcQ, Numerics.Quaternion.CreateFromAxisAngle(dirV, vRotationCorrection.X))
             If vRotationCorrection.Y <> 0 Then ptcQ = Numerics.Quaternion.Concatenate(ptcQ, Numerics.Quaternion.CreateFromAxisAngle(rotAxis, vRotationCorrection.Y))
             If vRotationCorrection.Z <> 0 Then ptcQ = Numerics.Quaternion.Concatenate(ptcQ, Numerics.Quaternion.CreateFromAxisAngle(Numerics.Vector3.Normalize(Numerics.Vector3.Cross(dirV, rotAxis)), vRotationCorrection.Z))

@@ -408,10 +408,7 @@ Public Class ParticleGenerator
     ''' using commas. Only commas are replaced.
     ''' </summary>
     Function c2p(ByVal d As Decimal) As String
-        Dim s As String
-
-        s = Replace(d.ToString(), ",", ".")
-        c2p = s
+        c2p = Replace(d.ToString(), ",", ".")
     End Function
 
     Sub ShuffleAndPositivierePointArray()
@@ -494,7 +491,7 @@ NewParticleChoice:
 
         ' No neighbour is near, so any direction fits and a random one is taken without testing.
         If neighbourPtcsToCheckAgainst(0) = -1 Then
-            iStart = CInt(RndInt(0, UBound(p)))
+            iStart = RndInt(0, UBound(p))
             ReDim Preserve ptcs(UBound(ptcs) + 1)
             ptcs(UBound(ptcs)).dir = p(iStart)
             ptcs(UBound(ptcs)).pm = ptc.pm
@@ -507,7 +504,7 @@ NewParticleChoice:
             If UBound(ptcs) + 1 >= maxAmountParticles Then GoTo EndGeneration
         Else
             ReDim Preserve neighbourPtcsToCheckAgainst(UBound(neighbourPtcsToCheckAgainst) - 1)
-            iStart = CInt(RndInt(0, UBound(p)))
+            iStart = RndInt(0, UBound(p))
             Dim iEnde As Integer
             ' The search walks cyclically through p from iStart. iEnde is the index just before
             ' iStart, and the loop stops once it has been tried.
@@ -525,25 +522,22 @@ NewParticleChoice:
                 ptc.p1 = ptc.pm + (L / 2) * p(iStart)
                 ptc.p2 = ptc.pm + (-L / 2) * p(iStart)
                 For j = 0 To UBound(neighbourPtcsToCheckAgainst)
-                    Dim ptcimid As Numerics.Vector3 = ptc.pm
-                    Dim ptcidir As Numerics.Vector3 = ptc.dir
-
                     Dim nPimid As Numerics.Vector3 = ptcs(neighbourPtcsToCheckAgainst(j)).pm
                     Dim nPidir As Numerics.Vector3 = ptcs(neighbourPtcsToCheckAgainst(j)).dir
 
                     ' Both rods are treated as infinite lines. The distance between the lines is
                     ' never more than the distance between the finite rods, so a touching pair is
                     ' always rejected, and some pairs that do not touch are rejected too.
-                    Dim nrml = Numerics.Vector3.Cross(ptcidir, nPidir)
+                    Dim nrml = Numerics.Vector3.Cross(ptc.dir, nPidir)
 
                     Dim Dist As Decimal
                     ' Parallel directions give a zero cross product. The distance is then that of
                     ' the neighbour's centre from the candidate's line, which relies on ptc.dir
                     ' being unit length.
                     If Not nrml = Numerics.Vector3.Zero Then
-                        Dist = Math.Abs(Numerics.Vector3.Dot(Numerics.Vector3.Normalize(nrml), (Numerics.Vector3.Subtract(ptcimid, nPimid))))
+                        Dist = Math.Abs(Numerics.Vector3.Dot(Numerics.Vector3.Normalize(nrml), Numerics.Vector3.Subtract(ptc.pm, nPimid)))
                     Else
-                        Dist = Numerics.Vector3.Cross(ptcidir, (Numerics.Vector3.Subtract(ptcimid, nPimid))).Length
+                        Dist = Numerics.Vector3.Cross(ptc.dir, Numerics.Vector3.Subtract(ptc.pm, nPimid)).Length
                     End If
 
                     ' 2 * R is contact of the two surfaces; equality counts as a collision.
@@ -623,11 +617,9 @@ EndGeneration:
     ''' p1 and p2 must differ.
     ''' </summary>
     Private Function DistanceV3Point(ByVal p1 As Numerics.Vector3, ByVal p2 As Numerics.Vector3, ByVal px As Numerics.Vector3) As Decimal
-        Dim d As Decimal
         Dim direction As Numerics.Vector3
         direction = Numerics.Vector3.Normalize(Numerics.Vector3.Subtract(p2, p1))
-        d = (Numerics.Vector3.Cross(Numerics.Vector3.Subtract(px, p1), direction)).Length
-        DistanceV3Point = d
+        DistanceV3Point = Numerics.Vector3.Cross(Numerics.Vector3.Subtract(px, p1), direction).Length
     End Function
 
     ''' <summary>
@@ -701,7 +693,6 @@ EndGeneration:
 
 
         For i = 0 To UBound(ptcs)
-            dirVector = ptcs(i).p2 - ptcs(i).p1
             Dim dirX As Numerics.Vector3 = Numerics.Vector3.UnitX
             Dim dirV As Numerics.Vector3 = ptcs(i).dir
 
@@ -748,10 +739,10 @@ EndGeneration:
                     rotAxisQ = Numerics.Vector3.Normalize(Numerics.Vector3.Cross(dirY, rotAxis))
                     alignQ = Numerics.Quaternion.CreateFromAxisAngle(rotAxisQ, rotAngleQ)
                 Else
-                    dirY = Numerics.Vector3.Normalize(Numerics.Vector3.Transform(dirY, Numerics.Quaternion.CreateFromAxisAngle(dirV, CSng(Math.PI / 2))))
+                    dirY = Numerics.Vector3.Normalize(Numerics.Vector3.Transform(dirY, Numerics.Quaternion.CreateFromAxisAngle(dirV, Math.PI / 2)))
                     rotAngleQ = Math.Acos(Numerics.Vector3.Dot(dirY, rotAxis))
                     rotAxisQ = Numerics.Vector3.Normalize(Numerics.Vector3.Cross(dirY, rotAxis))
-                    alignQ = Numerics.Quaternion.Concatenate(Numerics.Quaternion.CreateFromAxisAngle(dirV, CSng(Math.PI / 2)), Numerics.Quaternion.CreateFromAxisAngle(rotAxisQ, rotAngleQ))
+                    alignQ = Numerics.Quaternion.Concatenate(Numerics.Quaternion.CreateFromAxisAngle(dirV, Math.PI / 2), Numerics.Quaternion.CreateFromAxisAngle(rotAxisQ, rotAngleQ))
                 End If
             End If
 

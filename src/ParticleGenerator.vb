@@ -219,7 +219,7 @@ Public Class ParticleGenerator
             k(i).midpointid = UBound(p) - UBound(k) + i
             ' Midpoints are pushed back onto the unit sphere, so every direction in p stays unit
             ' length.
-            p(k(i).midpointid) = Numerics.Vector3.Normalize(Numerics.Vector3.Add((p(k(i).p1id)), (p(k(i).p2id))))
+            p(k(i).midpointid) = Numerics.Vector3.Normalize(Numerics.Vector3.Add(p(k(i).p1id), p(k(i).p2id)))
         Next
 
         ReDim kanteTemp(0)
@@ -453,8 +453,8 @@ Public Class ParticleGenerator
         ' centre may take. They are shrunk by L/2 + R so a rod of any orientation stays inside.
         ' Example: width 10, L 2, R 0.5 gives 5 - 1.5 = 3.5. ptcwrite adds L/2 + R back when
         ' saving, so Fill must run only once per set of inputs.
-        limit1 = (limit1) / 2 - (L / 2 + R)
-        limit2 = (limit2) / 2 - (L / 2 + R)
+        limit1 = limit1 / 2 - (L / 2 + R)
+        limit2 = limit2 / 2 - (L / 2 + R)
 
         ReDim ptcs(0)
         Randomize()

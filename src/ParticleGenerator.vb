@@ -681,7 +681,6 @@ EndGeneration:
 
         Dim dirVector As Numerics.Vector3
         Dim rotAxis As Numerics.Vector3
-        Dim rotAxisV As Numerics.Vector3
         Dim dirY As Numerics.Vector3
         Dim rotAngle As Double
 
@@ -710,15 +709,14 @@ EndGeneration:
                 ' 90° turn about Z (the quaternion (0, 0, √½, √½)) that takes X to Y. Concatenate
                 ' applies its first argument first.
                 If Math.Abs(rotAngle) > kleineWinkel And Math.Abs(rotAngle) < Math.PI - kleineWinkel Then
-                    rotAxisV = Numerics.Vector3.Normalize(Numerics.Vector3.Cross(dirX, dirV))
-                    rotQ = Numerics.Quaternion.CreateFromAxisAngle(rotAxisV, rotAngle)
+                    rotAxis = Numerics.Vector3.Normalize(Numerics.Vector3.Cross(dirX, dirV))
+                    rotQ = Numerics.Quaternion.CreateFromAxisAngle(rotAxis, rotAngle)
                 Else
                     dirX = Numerics.Vector3.UnitY
                     rotAngle = Math.Acos(Numerics.Vector3.Dot(dirX, dirV))
-                    rotAxisV = Numerics.Vector3.Normalize(Numerics.Vector3.Cross(dirX, dirV))
-                    rotQ = Numerics.Quaternion.Normalize(Numerics.Quaternion.Concatenate(New Numerics.Quaternion(0, 0, Math.Sqrt(1 / 2), Math.Sqrt(1 / 2)), Numerics.Quaternion.CreateFromAxisAngle(rotAxisV, rotAngle)))
+                    rotAxis = Numerics.Vector3.Normalize(Numerics.Vector3.Cross(dirX, dirV))
+                    rotQ = Numerics.Quaternion.Normalize(Numerics.Quaternion.Concatenate(New Numerics.Quaternion(0, 0, Math.Sqrt(1 / 2), Math.Sqrt(1 / 2)), Numerics.Quaternion.CreateFromAxisAngle(rotAxis, rotAngle)))
                 End If
-                rotAxis = rotAxisV
             End If
 
             ' dirY is the particle's Y axis after rotQ, and both it and rotAxis are perpendicular
